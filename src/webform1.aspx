@@ -349,7 +349,7 @@
         <asp:Image id="imgLblLeft4" runat="server" AlternateText="" />
         <asp:Label id="lblPanelCss" runat="server" Text="Panel CSS" />
         <asp:ImageButton id="ibRefreshPanel" runat="server" AlternateText="Refresh Preview" />
-        <div><asp:TextBox id="txtPanelCss" runat="server" TextMode="MultiLine" Rows="8" Columns="60" AutoPostBack="True" /></div>
+        <div><asp:TextBox id="txtPanelCss" runat="server" TextMode="MultiLine" Rows="8" Columns="60" /></div>
         <asp:Image id="imgLblLeft5" runat="server" AlternateText="" />
         <asp:Label id="lblDHTMLPanel" runat="server" Text="Preview" />
         <bellevia:UltimatePanel id="up" runat="server" />
