@@ -94,7 +94,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         lblCopyright.Text = "© 2002-2004 Bellevia LLC. All rights reserved."
         lblCopyright.Visible = True
         lblCopyright.Font.Name = "Verdana"
-        FontUnit.Point(8)
+        lblCopyright.Font.Size = FontUnit.Point(8)
         lblCopyright.BackColor = Color.White
         lblCopyright.ForeColor = Color.SteelBlue
         lblCopyright.Style.Add("POSITION", "absolute")
