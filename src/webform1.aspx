@@ -4,6 +4,7 @@
 <!DOCTYPE html>
 <html>
 <head>
+  <meta charset="utf-8" />
   <title>Panel Builder</title>
 </head>
 <body>
