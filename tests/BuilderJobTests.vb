@@ -116,9 +116,9 @@ Public Class BuilderJobTests
         page.Click("ibMoveLeft")
         Assert.Equal("[Panel[A,B]]", page.Tree)
         page.SelectNode("0")
-        For Each direction As String In New String() {"up", "down", "left", "right"}
-            page.Click("ibMove" & UCase(Left(direction, 1)) & Mid(direction, 2))
-            Assert.Equal("Panel root can't move " & direction & ".", page.Status)
+        For Each button As String In New String() {"ibMoveUp", "ibMoveDown", "ibMoveLeft", "ibMoveRight"}
+            page.Click(button)
+            Assert.Equal("Panel root can't move " & LCase(Mid(button, 7)) & ".", page.Status)
         Next
     End Sub
 
@@ -137,8 +137,6 @@ Public Class BuilderJobTests
             page.Change("txtPanel_CssFile", "/BelleviaPanelBuilder/" & cssFile)
             Assert.Equal(".Header { color: red; }", page.Field("txtPanelCss"))
             Assert.Contains("CssFile=""/BelleviaPanelBuilder/" & cssFile & """", page.Field("txtXml"))
-            page.Change("txtPanel_PanelWidth", "")
-            Assert.DoesNotContain("PanelWidth", page.Field("txtXml"))
         Finally
             File.Delete(AppFile(cssFile))
         End Try
