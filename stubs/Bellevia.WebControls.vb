@@ -107,9 +107,7 @@ Namespace Global.Bellevia.WebControls
                             Next
                         End If
                         xml.Append(">")
-                        If hasChildren Then
-                            AppendItems(xml, data, itemID)
-                        End If
+                        AppendItems(xml, data, itemID)
                         xml.Append("</Group>")
                     End If
                     xml.Append("</Item>")
