@@ -570,10 +570,13 @@ Public Class PanelDesigner
         Dim parent As xml.XmlNode = moving.FirstChild
         ' The moved item's empty Group is discarded, matching items added under a non-root parent.
         moving.RemoveChild(parent)
-        ' The previous sibling's first child must be its Group. If that sibling has no children,
-        ' target becomes Nothing and AppendChild throws. AppendChild detaches moving from its old
-        ' group.
-        target = target.FirstChild
+        ' The previous sibling's first child is its Group; a sibling with no children gets its
+        ' Group created here, as in AddNewItem. AppendChild detaches moving from its old group.
+        If Not (target.HasChildNodes) Then
+            target = AddNewGroup(target)
+        Else
+            target = target.FirstChild
+        End If
         target.AppendChild(moving)
         Return True
     End Function

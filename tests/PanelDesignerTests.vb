@@ -44,4 +44,20 @@ Public Class PanelDesignerTests
         Assert.False(panel.MoveRight("Item2"))
         Assert.Equal(before, panel.GetPanel())
     End Sub
+
+    <Fact> _
+    Public Sub MoveRightGivesTheItemAboveAGroupWhenItHasNone()
+        Dim panel As PanelDesigner = BlankPanel()
+        panel.AddNewItem(ROOT, "A", "A")
+        panel.AddNewItem("A", "Y", "Y")
+        panel.AddNewItem("A", "Z", "Z")
+        panel.AddNewItem("Z", "W", "W")
+        Assert.True(panel.MoveLeft("W"))
+        Assert.True(panel.MoveUp("W"))
+        Assert.True(panel.MoveRight("W"))
+        Dim document As New System.Xml.XmlDocument
+        document.LoadXml(panel.GetPanel())
+        Assert.NotNull(document.SelectSingleNode("//Item[@ID='A']/Group/Item[@ID='Y']/Group/Item[@ID='W']"))
+        Assert.NotNull(document.SelectSingleNode("//Item[@ID='A']/Group/Item[@ID='Y']/following-sibling::Item[@ID='Z']"))
+    End Sub
 End Class
