@@ -598,14 +598,15 @@ Public Class PanelDesigner
         ' concat(): a"b'c becomes concat("a", '"', "b'c"). Such an ID always contains a double
         ' quote, so concat() gets at least three arguments.
         If InStr(itemID, """") = 0 Then
-            search = "//Item [@ID=""" & itemID & """]"
+            search = "//*[local-name()='Item'][@ID=""" & itemID & """]"
         ElseIf InStr(itemID, "'") = 0 Then
-            search = "//Item [@ID='" & itemID & "']"
+            search = "//*[local-name()='Item'][@ID='" & itemID & "']"
         Else
-            search = "//Item [@ID=concat(""" & Replace(itemID, """", """, '""', """) & """)]"
+            search = "//*[local-name()='Item'][@ID=concat(""" & Replace(itemID, """", """, '""', """) & """)]"
         End If
         ' Searches all depths and returns the first match in document order, so IDs must be
-        ' unique. An unmatched ID returns Nothing.
+        ' unique. Items match by local name, in no namespace as AddNewItem makes them or in the
+        ' panel's default namespace as a file may hold them. An unmatched ID returns Nothing.
         Return xmlPanel.DocumentElement.SelectSingleNode(search)
     End Function
 

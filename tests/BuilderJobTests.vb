@@ -222,6 +222,11 @@ Public Class BuilderJobTests
             page.Submit(New String() {"BrowseText", xmlFile}, "ibOpenPanel")
             Assert.Equal("Panel XML file cannot be loaded.", page.Status)
             Assert.Equal("[Panel[Seven[Nine,New Item]]]", page.Tree)
+            ' Groups and items that inherit the panel's default namespace are found too.
+            File.WriteAllText(xmlFile, "<Panel xmlns=""http://schemas.bellevia.com/WebControls/UltimatePanel""><Group>" & _
+                "<Item ID=""Item7"" Caption=""Seven""><Group Display=""AlwaysOpen""><Item ID=""Item9"" Caption=""Nine"" /></Group></Item></Group></Panel>")
+            page.Submit(New String() {"BrowseText", xmlFile}, "ibOpenPanel").SelectNode("0.0")
+            Assert.Equal("AlwaysOpen", page.Field("ddlGroup_Display"))
         Finally
             File.Delete(xmlFile)
         End Try
