@@ -1307,10 +1307,13 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         command_Item = New OleDbCommand("DELETE FROM BelleviaPanelItem WHERE (PanelID = ?)", conn)
         command_Item.Parameters.AddWithValue("?", panelIdStr)
         Call conn.open
-        command_Panel.executeNonQuery
-        command_Group.executeNonQuery
-        command_Item.executeNonQuery
-        Call conn.close
+        Try
+            command_Panel.executeNonQuery
+            command_Group.executeNonQuery
+            command_Item.executeNonQuery
+        Finally
+            Call conn.close
+        End Try
     End Sub
 
     Private Sub SavePanelToDB(ByRef panelNode As XmlNode, panelIdStr As String, connString As String)
@@ -1328,8 +1331,11 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         conn = New OleDbConnection(connString)
         command = New OleDbCommand("INSERT INTO BelleviaPanel (" & fields & ") values (" & values & ")", conn)
         Call conn.open
-        command.ExecuteNonQuery
-        Call conn.close
+        Try
+            command.ExecuteNonQuery
+        Finally
+            Call conn.close
+        End Try
     End Sub
 
     Private Function SaveGroupToDB(ByRef groupNode As XmlNode, panelIdStr As String, connString As String) As String
@@ -1353,8 +1359,11 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
             conn = New OleDbConnection(connString)
             command = New OleDbCommand("INSERT INTO BelleviaPanelGroup (" & fields & ") values (" & values & ")", conn)
             Call conn.open
-            command.ExecuteNonQuery
-            Call conn.close
+            Try
+                command.ExecuteNonQuery
+            Finally
+                Call conn.close
+            End Try
         End If
         Return groupIdStr
     End Function
@@ -1382,8 +1391,11 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         conn = New OleDbConnection(connString)
         command = New OleDbCommand("INSERT INTO BelleviaPanelItem (" & fields & ") values (" & values & ")", conn)
         Call conn.open
-        command.ExecuteNonQuery
-        Call conn.close
+        Try
+            command.ExecuteNonQuery
+        Finally
+            Call conn.close
+        End Try
     End Sub
 
     Private Sub SaveCssFile()
