@@ -453,7 +453,7 @@ Public Class PanelDesigner
         ' which MoveRight relies on. GetGroupProperty and SetGroupProperty therefore need a
         ' top-level item or one given a Group by MoveLeft.
         If parentID = PANEL_ROOT_ITEM_ID Then
-            newItem = AddNewGroup(newItem)
+            AddNewGroup(newItem)
         End If
     End Sub
 
@@ -529,7 +529,6 @@ Public Class PanelDesigner
         ' moving.ParentNode is its Group, and that Group's parent is the owning item. When the
         ' owner is the document element, the item is already top-level.
         If Not ((moving.ParentNode.ParentNode Is xmlPanel.DocumentElement)) Then
-            Dim parent As xml.XmlNode = moving.ParentNode
             Dim grandparent As xml.XmlNode = moving.ParentNode.ParentNode.ParentNode
             Dim target As xml.XmlNode = moving.ParentNode.ParentNode
             ' Places the item right after the item that owned it, inside the owner's containing
@@ -537,7 +536,7 @@ Public Class PanelDesigner
             grandparent.InsertAfter(moving, target)
             ' Appends an empty Group so the moved item can hold children and take group properties
             ' like a top-level item. It goes after any children the item already has.
-            moving = AddNewGroup(moving)
+            AddNewGroup(moving)
             Return True
         Else
             Return False
@@ -567,9 +566,9 @@ Public Class PanelDesigner
             Return False
         End If
         Dim target As xml.XmlNode = moving.PreviousSibling
-        Dim parent As xml.XmlNode = moving.FirstChild
+        Dim group As xml.XmlNode = moving.FirstChild
         ' The moved item's empty Group is discarded, matching items added under a non-root parent.
-        moving.RemoveChild(parent)
+        moving.RemoveChild(group)
         ' The previous sibling's first child is its Group; a sibling with no children gets its
         ' Group created here, as in AddNewItem. AppendChild detaches moving from its old group.
         If Not (target.HasChildNodes) Then

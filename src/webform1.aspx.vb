@@ -750,7 +750,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     ''''''' Load Item Properties '''''''''''''''''
     Private Sub LoadItemProperties(ByVal itemID As String)
         Dim ddl As DropDownList
-        Dim itemName As String
+        Dim itemType As String
         Dim isSubgroup, isGroupHeader As Boolean
         Dim itemTreeNode As Microsoft.Web.UI.WebControls.TreeNode = tv.GetNodeFromIndex(tv.SelectedNodeIndex)
         If itemTreeNode.Parent.ID = PANEL_ROOT_ITEM_ID Then
@@ -762,20 +762,20 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         ddl = mp.FindControl("ddlItem_Type")
         ddl.SelectedIndex = -1
         ddl.Items.FindByText(panel.GetItemProperty(itemID, "Type")).Selected = True
-        itemName = panel.GetItemProperty(itemID, "Type")
-        If itemName = "Text" Then
+        itemType = panel.GetItemProperty(itemID, "Type")
+        If itemType = "Text" Then
             CType(mp.FindControl("pnlItem_Text1"), Panel).Visible = True
             CType(mp.FindControl("pnlItem_Text2"), Panel).Visible = True
             CType(mp.FindControl("pnlItem_Image"), Panel).Visible = False
             CType(mp.FindControl("pnlItem_ServerControl"), Panel).Visible = False
             CType(mp.FindControl("pnlItem_ItemCss"), Panel).Visible = True
-        ElseIf itemName = "Image" Then
+        ElseIf itemType = "Image" Then
             CType(mp.FindControl("pnlItem_Text1"), Panel).Visible = True
             CType(mp.FindControl("pnlItem_Text2"), Panel).Visible = True
             CType(mp.FindControl("pnlItem_Image"), Panel).Visible = True
             CType(mp.FindControl("pnlItem_ServerControl"), Panel).Visible = False
             CType(mp.FindControl("pnlItem_ItemCss"), Panel).Visible = True
-        ElseIf itemName = "ServerControl" Then
+        ElseIf itemType = "ServerControl" Then
             CType(mp.FindControl("pnlItem_Text1"), Panel).Visible = False
             CType(mp.FindControl("pnlItem_Text2"), Panel).Visible = False
             CType(mp.FindControl("pnlItem_Image"), Panel).Visible = False
@@ -921,10 +921,10 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
 
     ''''''' Item Control Command Buttons '''''''''''''''''
     Private Sub ibAddItem_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ibAddItem.Click
-        Dim itemName As String
+        Dim itemType As String
         Dim newItemID, newItemName As String
-        itemName = panel.GetItemProperty(selectedItemID, "Type")
-        If itemName = "ServerControl" Then
+        itemType = panel.GetItemProperty(selectedItemID, "Type")
+        If itemType = "ServerControl" Then
             lblStatus.Text = "ServerControl can't have items."
         Else
             txtItemCount.Text = CInt(txtItemCount.Text) + 1
@@ -937,7 +937,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     End Sub
 
     Private Sub ibDelete_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ibDelete.Click
-        Dim thisItemID, itemName As String
+        Dim thisItemID As String
         Dim tn As Microsoft.Web.UI.WebControls.TreeNode
         If tv.SelectedNodeIndex = "0" Then
             lblStatus.Text = "Panel root can't be removed."
