@@ -8,7 +8,7 @@ Option Explicit On
 ''' child must be the Group.
 ''' </summary>
 Public Class PanelDesigner
-    Private xmlPanel As New XML.XmlDocument
+    Private xmlPanel As New Xml.XmlDocument
     ''' <summary>
     ''' Keys are a prefix (_panel, _group or _item) followed by the attribute name, so the
     ''' Get*Property methods find a default by concatenation. Hashtable.Add throws on a duplicate
@@ -334,11 +334,11 @@ Public Class PanelDesigner
     '*  associated by that particular property's name.
     '******************************************************************
     Private Function GetXMLAttribute(ByVal name As String, _
-            ByVal node As xml.XmlNode, ByVal defaultName As String) _
+            ByVal node As Xml.XmlNode, ByVal defaultName As String) _
             As String
         ' node must be an element, because Attributes is Nothing for other node types. An
         ' attribute that is present but empty returns "" rather than the default.
-        Dim xmlName As XML.XmlNode = node.Attributes.GetNamedItem(name)
+        Dim xmlName As Xml.XmlNode = node.Attributes.GetNamedItem(name)
         If Not (xmlName Is Nothing) Then
             Return xmlName.InnerText
         Else
@@ -358,8 +358,8 @@ Public Class PanelDesigner
     '*  is removed if it is present.
     '******************************************************************
     Private Sub SetXMLAttribute(ByVal name As String, ByVal value As _
-            String, ByVal node As xml.XmlNode)
-        Dim xmlName As XML.XmlNode = node.Attributes.GetNamedItem(name)
+            String, ByVal node As Xml.XmlNode)
+        Dim xmlName As Xml.XmlNode = node.Attributes.GetNamedItem(name)
         If Not (xmlName Is Nothing) Then
             ' Blank means remove, so a later read returns the default instead of "". After
             ' SetPanelProperty("PanelWidth", "") the call GetPanelProperty("PanelWidth") gives
@@ -383,8 +383,8 @@ Public Class PanelDesigner
     '*  This function adds an XML attribute into an existing XML node.
     '******************************************************************
     Private Sub AddXMLAttribute(ByVal name As String, ByVal value As _
-            String, ByVal node As xml.XmlNode)
-        Dim xmlName As xml.XmlAttribute
+            String, ByVal node As Xml.XmlNode)
+        Dim xmlName As Xml.XmlAttribute
         ' Unlike SetXMLAttribute, this writes even a blank value. SetNamedItem replaces an
         ' existing attribute of the same name.
         xmlName = node.OwnerDocument.CreateAttribute(name)
@@ -399,8 +399,8 @@ Public Class PanelDesigner
     '*  This function adds an XML element into an existing XML node.
     '******************************************************************
     Private Function AddXMLElement(ByVal name As String, ByVal node As _
-            xml.XmlNode) As XML.XmlNode
-        Dim value As xml.XmlElement
+            Xml.XmlNode) As Xml.XmlNode
+        Dim value As Xml.XmlElement
         ' The element is appended as the last child, after any existing siblings.
         value = node.OwnerDocument.CreateElement(name)
         node.AppendChild(value)
@@ -412,8 +412,8 @@ Public Class PanelDesigner
     '*
     '*  This function adds a new group XML subnode into the node
     '******************************************************************
-    Private Function AddNewGroup(ByVal node As xml.XmlNode) As _
-            XML.XmlNode
+    Private Function AddNewGroup(ByVal node As Xml.XmlNode) As _
+            Xml.XmlNode
         Return AddXMLElement("Group", node)
     End Function
 
@@ -430,7 +430,7 @@ Public Class PanelDesigner
     '******************************************************************
     Public Sub AddNewItem(ByVal parentID As String, ByVal itemID As _
             String, ByVal itemName As String)
-        Dim newItem, parent As xml.XmlNode
+        Dim newItem, parent As Xml.XmlNode
         ' Top-level items hang off the document element. Any other parent is looked up by ID, and
         ' an unknown ID leaves parent as Nothing so the next test throws.
         If parentID = PANEL_ROOT_ITEM_ID Then
@@ -465,8 +465,8 @@ Public Class PanelDesigner
     Public Sub RemoveItem(ByVal itemID As String)
         ' The item's whole subtree, including its Group and nested items, goes with it. If the ID
         ' is unknown, removing is Nothing and the next line throws.
-        Dim removing As xml.XmlNode = FindNode(itemID)
-        Dim parent As xml.XmlNode = removing.ParentNode
+        Dim removing As Xml.XmlNode = FindNode(itemID)
+        Dim parent As Xml.XmlNode = removing.ParentNode
         parent.RemoveChild(removing)
         ' Only the top-level Group is dropped when it empties, which restores the LoadBlank shape
         ' so the next root AddNewItem recreates it. An empty Group inside an item is kept, since
@@ -485,12 +485,12 @@ Public Class PanelDesigner
     '*  If no movement occurs it returns False, and True otherwise.
     '******************************************************************
     Public Function MoveUp(ByVal itemID As String) As Boolean
-        Dim moving As xml.XmlNode = FindNode(itemID)
+        Dim moving As Xml.XmlNode = FindNode(itemID)
         ' Moves only within the same parent. An item first in its group stays put and never
         ' crosses into another group.
         If Not (moving.PreviousSibling Is Nothing) Then
-            Dim parent As xml.XmlNode = moving.ParentNode
-            Dim target As xml.XmlNode = moving.PreviousSibling
+            Dim parent As Xml.XmlNode = moving.ParentNode
+            Dim target As Xml.XmlNode = moving.PreviousSibling
             ' InsertBefore detaches moving from its current position first, so this swaps the two
             ' siblings.
             parent.InsertBefore(moving, target)
@@ -507,11 +507,11 @@ Public Class PanelDesigner
     '*  If no movement occurs it returns False, and True otherwise.
     '******************************************************************
     Public Function MoveDown(ByVal itemID As String) As Boolean
-        Dim moving As xml.XmlNode = FindNode(itemID)
+        Dim moving As Xml.XmlNode = FindNode(itemID)
         ' Mirror of MoveUp: returns False for the last item in its group.
         If Not (moving.NextSibling Is Nothing) Then
-            Dim parent As xml.XmlNode = moving.ParentNode
-            Dim target As xml.XmlNode = moving.NextSibling
+            Dim parent As Xml.XmlNode = moving.ParentNode
+            Dim target As Xml.XmlNode = moving.NextSibling
             parent.InsertAfter(moving, target)
             Return True
         End If
@@ -525,12 +525,12 @@ Public Class PanelDesigner
     '*  if the parent of a group is not the root Panel node.
     '******************************************************************
     Public Function MoveLeft(ByVal itemID As String) As Boolean
-        Dim moving As xml.XmlNode = FindNode(itemID)
+        Dim moving As Xml.XmlNode = FindNode(itemID)
         ' moving.ParentNode is its Group, and that Group's parent is the owning item. When the
         ' owner is the document element, the item is already top-level.
         If Not ((moving.ParentNode.ParentNode Is xmlPanel.DocumentElement)) Then
-            Dim grandparent As xml.XmlNode = moving.ParentNode.ParentNode.ParentNode
-            Dim target As xml.XmlNode = moving.ParentNode.ParentNode
+            Dim grandparent As Xml.XmlNode = moving.ParentNode.ParentNode.ParentNode
+            Dim target As Xml.XmlNode = moving.ParentNode.ParentNode
             ' Places the item right after the item that owned it, inside the owner's containing
             ' Group. The Group it leaves stays in place even if it is now empty.
             grandparent.InsertAfter(moving, target)
@@ -554,7 +554,7 @@ Public Class PanelDesigner
     '*  can be moved.
     '******************************************************************
     Public Function MoveRight(ByVal itemID As String) As Boolean
-        Dim moving As xml.XmlNode = FindNode(itemID)
+        Dim moving As Xml.XmlNode = FindNode(itemID)
         ' Needs a previous sibling to move under and a child, its Group, to discard.
         If (((moving.PreviousSibling Is Nothing) Or _
             (Not (moving.HasChildNodes)))) Then
@@ -565,8 +565,8 @@ Public Class PanelDesigner
         If moving.FirstChild.HasChildNodes Then
             Return False
         End If
-        Dim target As xml.XmlNode = moving.PreviousSibling
-        Dim group As xml.XmlNode = moving.FirstChild
+        Dim target As Xml.XmlNode = moving.PreviousSibling
+        Dim group As Xml.XmlNode = moving.FirstChild
         ' The moved item's empty Group is discarded, matching items added under a non-root parent.
         moving.RemoveChild(group)
         ' The previous sibling's first child is its Group; a sibling with no children gets its
@@ -586,7 +586,7 @@ Public Class PanelDesigner
     '*  This function efficiently finds a node by searching by the
     '*  XPATH represented by the ID of the Item that is desired.
     '******************************************************************
-    Private Function FindNode(ByVal itemID As String) As XML.XmlNode
+    Private Function FindNode(ByVal itemID As String) As Xml.XmlNode
         ' The reserved root ID never reaches XPath.
         If itemID = PANEL_ROOT_ITEM_ID Then
             Return xmlPanel.DocumentElement
@@ -619,7 +619,7 @@ Public Class PanelDesigner
     '*
     '*  This function obtains the ID of a particular xml node
     '******************************************************************
-    Public Function GetItemID(ByVal node As xml.XmlNode) As String
+    Public Function GetItemID(ByVal node As Xml.XmlNode) As String
         Return (GetXMLAttribute("ID", node, "_itemID"))
     End Function
 
@@ -628,7 +628,7 @@ Public Class PanelDesigner
     '*
     '*  This function obtains the Name of a particular xml node
     '******************************************************************
-    Public Function GetItemName(ByVal node As xml.XmlNode) As String
+    Public Function GetItemName(ByVal node As Xml.XmlNode) As String
         Return GetXMLAttribute("Caption", node, "_itemCaption")
     End Function
 
@@ -639,7 +639,7 @@ Public Class PanelDesigner
     '*  level properties.
     '******************************************************************
     Public Sub SetPanelProperty(ByVal name As String, ByVal value As String)
-        Dim node As XML.XmlNode = xmlPanel.DocumentElement
+        Dim node As Xml.XmlNode = xmlPanel.DocumentElement
         SetXMLAttribute(name, value, node)
     End Sub
 
@@ -650,7 +650,7 @@ Public Class PanelDesigner
     '*  level properties.
     '******************************************************************
     Public Function GetPanelProperty(ByVal name As String) As String
-        Dim node As XML.XmlNode = xmlPanel.DocumentElement
+        Dim node As Xml.XmlNode = xmlPanel.DocumentElement
         ' The default key is "_panel" plus the name, so "SmoothTimeout" falls back to
         ' _panelSmoothTimeout, "2".
         Return GetXMLAttribute(name, node, "_panel" & name)
@@ -665,7 +665,7 @@ Public Class PanelDesigner
     Public Sub SetGroupProperty(ByVal itemID As String, ByVal name As String, ByVal value As String)
         ' This gets the Group node, which is the root node for the item
         ' specified by itemID
-        Dim node As XML.XmlNode = FindNode(itemID).FirstChild
+        Dim node As Xml.XmlNode = FindNode(itemID).FirstChild
         ' For the panel root ID this is the top-level Group. For an item without a Group, node is
         ' Nothing and this call throws.
         SetXMLAttribute(name, value, node)
@@ -680,7 +680,7 @@ Public Class PanelDesigner
     Public Function GetGroupProperty(ByVal itemID As String, ByVal name As String) As String
         ' This gets the Group node, which is the root node for the item
         ' specified by itemID
-        Dim node As XML.XmlNode = FindNode(itemID).FirstChild
+        Dim node As Xml.XmlNode = FindNode(itemID).FirstChild
         ' Names map to "_group" plus the name, so "Display" falls back to "InitiallyOpen" and
         ' "Marquee_ScrollDelay" to "85".
         Return GetXMLAttribute(name, node, "_group" & name)
@@ -693,7 +693,7 @@ Public Class PanelDesigner
     '*  properties.
     '******************************************************************
     Public Sub SetItemProperty(ByVal itemID As String, ByVal name As String, ByVal value As String)
-        Dim node As XML.XmlNode = FindNode(itemID)
+        Dim node As Xml.XmlNode = FindNode(itemID)
         ' A blank value removes the attribute, so the item then reads its default.
         SetXMLAttribute(name, value, node)
     End Sub
@@ -706,7 +706,7 @@ Public Class PanelDesigner
     '******************************************************************
     Public Function GetItemProperty(ByVal itemID As String, _
             ByVal name As String) As String
-        Dim node As XML.XmlNode = FindNode(itemID)
+        Dim node As Xml.XmlNode = FindNode(itemID)
         ' Names map to "_item" plus the name, so item CSS is "ItemCssClass" (key
         ' _itemItemCssClass) and "Enabled" falls back to "True".
         Return GetXMLAttribute(name, node, "_item" & name)

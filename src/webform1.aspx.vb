@@ -396,10 +396,10 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim xmlDoc As XmlDocument = New XmlDocument()
         Dim firstGroupNode As XmlNode
         Call ClearTreeView()
-        xmlDoc.loadXml(panel.GetPanel())
-        firstGroupNode = xmlDoc.documentElement.firstChild
+        xmlDoc.LoadXml(panel.GetPanel())
+        firstGroupNode = xmlDoc.DocumentElement.FirstChild
         If Not firstGroupNode Is Nothing Then
-            Call LoadGroup(firstGroupNode, tv.nodes(0))
+            Call LoadGroup(firstGroupNode, tv.Nodes(0))
         End If
     End Sub
 
@@ -410,7 +410,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim itemNode As XmlNode
         Dim groupNodes As XmlNodeList
         Dim newNode As Microsoft.Web.UI.WebControls.TreeNode
-        groupNodes = groupNode.childNodes
+        groupNodes = groupNode.ChildNodes
         GroupNodesCount = groupNodes.Count
         For i = 0 To GroupNodesCount - 1
             itemNode = groupNodes(i)
@@ -422,12 +422,12 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
             newNode = New Microsoft.Web.UI.WebControls.TreeNode
             newNode.ID = itemID
             newNode.Text = itemName
-            parent.nodes.add(newNode)
+            parent.Nodes.Add(newNode)
             If newNode.ID = selectedItemID Then
-                tv.selectedNodeIndex = newNode.GetNodeIndex
+                tv.SelectedNodeIndex = newNode.GetNodeIndex
             End If
             If itemNode.HasChildNodes Then
-                Call LoadGroup(itemNode.firstChild, newNode)
+                Call LoadGroup(itemNode.FirstChild, newNode)
             End If
         Next
     End Sub
@@ -444,7 +444,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Catch e As System.Exception
             lblStatus.Text = e.Message
         Finally
-            up.PanelCssText = txtPanelCss.text
+            up.PanelCssText = txtPanelCss.Text
         End Try
     End Sub
 
@@ -1038,7 +1038,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub ddlPanel_ShowHide_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetPanelProperty(controlID, controlText)
         LoadPanelProperties() ' since DropDownList property is used for "hide/show control" flag
     End Sub
@@ -1046,7 +1046,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Panel_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetPanelProperty(controlID, controlText)
     End Sub
 
@@ -1060,14 +1060,14 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Group_OnTextChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, TextBox).ID
-        controlText = CType(sender, TextBox).text
+        controlText = CType(sender, TextBox).Text
         Call SetGroupProperty(controlID, controlText)
     End Sub
 
     Public Sub ddlGroup_Scroll_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetGroupProperty(controlID, controlText)
         LoadGroupProperties(selectedItemID) ' since DropDownList property is used for "hide/show control" flag
     End Sub
@@ -1075,7 +1075,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub ddlGroup_Filter_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetGroupProperty(controlID, controlText)
         LoadGroupProperties(selectedItemID)
     End Sub
@@ -1083,7 +1083,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub ddlGroup_Transition_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetGroupProperty(controlID, controlText)
         LoadGroupProperties(selectedItemID)
     End Sub
@@ -1091,7 +1091,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub ddlGroup_Marquee_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetGroupProperty(controlID, controlText)
         LoadGroupProperties(selectedItemID) ' since DropDownList property is used for "hide/show control" flag
     End Sub
@@ -1099,7 +1099,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Group_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetGroupProperty(controlID, controlText)
     End Sub
 
@@ -1113,7 +1113,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub txtItem_Caption_OnTextChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, TextBox).ID
-        controlText = CType(sender, TextBox).text
+        controlText = CType(sender, TextBox).Text
         Call SetItemProperty(controlID, controlText)
         Call LoadPanelIntoTreeView()
     End Sub
@@ -1121,7 +1121,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Item_OnTextChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, TextBox).ID
-        controlText = CType(sender, TextBox).text
+        controlText = CType(sender, TextBox).Text
         Call SetItemProperty(controlID, controlText)
     End Sub
 
@@ -1130,7 +1130,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim itemChildrenCount As Integer
         Dim itemTreeNode As Microsoft.Web.UI.WebControls.TreeNode
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         itemTreeNode = tv.GetNodeFromIndex(tv.SelectedNodeIndex)
         parentItemID = itemTreeNode.Parent.ID
         itemChildrenCount = itemTreeNode.Nodes.Count
@@ -1150,7 +1150,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Item_OnSelectedIndexChanged(sender As Object, e As EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, DropDownList).ID
-        controlText = CType(sender, DropDownList).selectedItem.text
+        controlText = CType(sender, DropDownList).SelectedItem.Text
         Call SetItemProperty(controlID, controlText)
     End Sub
 
@@ -1236,7 +1236,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
                     txtItemCount.Text = GetHighestItemID()
                     lblPanelModified.Visible = False  ' remove "Modified" word
                 Catch ex As Exception
-                    lblStatus.Text = ex.message
+                    lblStatus.Text = ex.Message
                 End Try
             Else
                 lblStatus.Text = "PanelID must be provided."
@@ -1255,9 +1255,9 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
             If id <> "" Then
                 Try
                     Dim xmlDoc As XmlDocument = New XmlDocument()
-                    xmlDoc.loadXml(panel.GetPanel())
+                    xmlDoc.LoadXml(panel.GetPanel())
                     Dim panelNode As XmlNode
-                    panelNode = xmlDoc.documentElement
+                    panelNode = xmlDoc.DocumentElement
                     If Not panelNode Is Nothing Then
                         Call DeletePanelFromDB(id, conn)
                         Call SavePanelToDB(panelNode, id, conn)
@@ -1306,13 +1306,13 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         command_Group.Parameters.AddWithValue("?", panelIdStr)
         command_Item = New OleDbCommand("DELETE FROM BelleviaPanelItem WHERE (PanelID = ?)", conn)
         command_Item.Parameters.AddWithValue("?", panelIdStr)
-        Call conn.open
+        Call conn.Open
         Try
-            command_Panel.executeNonQuery
-            command_Group.executeNonQuery
-            command_Item.executeNonQuery
+            command_Panel.ExecuteNonQuery
+            command_Group.ExecuteNonQuery
+            command_Item.ExecuteNonQuery
         Finally
-            Call conn.close
+            Call conn.Close
         End Try
     End Sub
 
@@ -1321,20 +1321,20 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim fields, values As String 'db field names
         Dim command As OleDbCommand
         Dim conn As OleDbConnection
-        For Each attrib In panelNode.attributes
-            fields = fields & attrib.name & ","
-            values = values & "'" & Replace(attrib.value, "'", "''") & "',"
+        For Each attrib In panelNode.Attributes
+            fields = fields & attrib.Name & ","
+            values = values & "'" & Replace(attrib.Value, "'", "''") & "',"
         Next
         fields = "ID," & Left(fields, Len(fields) - 1)
         values = "'" & Replace(panelIdStr, "'", "''") & "'," & Left(values, Len(values) - 1)
-        values = replace(values,"&","&amp;")                'deal with invalid character
+        values = Replace(values,"&","&amp;")                'deal with invalid character
         conn = New OleDbConnection(connString)
         command = New OleDbCommand("INSERT INTO BelleviaPanel (" & fields & ") values (" & values & ")", conn)
-        Call conn.open
+        Call conn.Open
         Try
             command.ExecuteNonQuery
         Finally
-            Call conn.close
+            Call conn.Close
         End Try
     End Sub
 
@@ -1344,9 +1344,9 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim command As OleDbCommand
         Dim conn As OleDbConnection
         Dim groupIdStr As String
-        For Each attrib In groupNode.attributes
-            fields = fields & attrib.name & ","
-            values = values & "'" & Replace(attrib.value, "'", "''") & "',"
+        For Each attrib In groupNode.Attributes
+            fields = fields & attrib.Name & ","
+            values = values & "'" & Replace(attrib.Value, "'", "''") & "',"
         Next
         If fields <> "" Then
             groupCount += 1
@@ -1355,14 +1355,14 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
             values = "'" & Replace(panelIdStr, "'", "''") & "'," & values
             fields = "ID," & Left(fields, Len(fields) - 1)
             values = "'" & groupIdStr & "'," & Left(values, Len(values) - 1)
-            values = replace(values,"&","&amp;")                'deal with invalid character
+            values = Replace(values,"&","&amp;")                'deal with invalid character
             conn = New OleDbConnection(connString)
             command = New OleDbCommand("INSERT INTO BelleviaPanelGroup (" & fields & ") values (" & values & ")", conn)
-            Call conn.open
+            Call conn.Open
             Try
                 command.ExecuteNonQuery
             Finally
-                Call conn.close
+                Call conn.Close
             End Try
         End If
         Return groupIdStr
@@ -1373,9 +1373,9 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim fields, values As String 'db field names
         Dim command As OleDbCommand
         Dim conn As OleDbConnection
-        For Each attrib In itemNode.attributes
-            fields = fields & attrib.name & ","
-            values = values & "'" & Replace(attrib.value, "'", "''") & "',"
+        For Each attrib In itemNode.Attributes
+            fields = fields & attrib.Name & ","
+            values = values & "'" & Replace(attrib.Value, "'", "''") & "',"
         Next
         If groupIdStr <> "" Then
             fields = "GroupID," & fields
@@ -1387,14 +1387,14 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         values = "'" & Replace(sortOrderStr, "'", "''") & "'," & values
         fields = "ParentItemID," & Left(fields, Len(fields) - 1)
         values = "'" & Replace(parentItemIdStr, "'", "''") & "'," & Left(values, Len(values) - 1)
-        values = replace(values,"&","&amp;")                'deal with invalid character
+        values = Replace(values,"&","&amp;")                'deal with invalid character
         conn = New OleDbConnection(connString)
         command = New OleDbCommand("INSERT INTO BelleviaPanelItem (" & fields & ") values (" & values & ")", conn)
-        Call conn.open
+        Call conn.Open
         Try
             command.ExecuteNonQuery
         Finally
-            Call conn.close
+            Call conn.Close
         End Try
     End Sub
 
@@ -1410,8 +1410,8 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
             Try
                 cssFile = MapPath(cssFile)
                 Dim writer As StreamWriter = New StreamWriter(cssFile)
-                writer.write(txtPanelCss.Text)
-                writer.close
+                writer.Write(txtPanelCss.Text)
+                writer.Close
             Catch e As Exception
                 lblStatus.Text = "PanelCssFile is either read-only or not a valid URL."
             End Try
@@ -1422,8 +1422,8 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim xmlDoc As XmlDocument = New XmlDocument()
         Dim firstGroupNode As XmlNode
         Dim highestItemID As Integer = 0
-        xmlDoc.loadXml(panel.GetPanel())
-        firstGroupNode = xmlDoc.documentElement.firstChild
+        xmlDoc.LoadXml(panel.GetPanel())
+        firstGroupNode = xmlDoc.DocumentElement.FirstChild
         If Not firstGroupNode Is Nothing Then
             Call FindHighestItemID(firstGroupNode, highestItemID)
         End If
@@ -1435,7 +1435,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
         Dim itemID As String
         Dim itemNode As XmlNode
         Dim groupNodes As XmlNodeList
-        groupNodes = groupNode.childNodes
+        groupNodes = groupNode.ChildNodes
         GroupNodesCount = groupNodes.Count
         For i = 0 To GroupNodesCount - 1
             itemNode = groupNodes(i)
@@ -1447,7 +1447,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
                 End If
             End If
             If itemNode.HasChildNodes Then
-                Call FindHighestItemID(itemNode.firstChild, highestItemID)
+                Call FindHighestItemID(itemNode.FirstChild, highestItemID)
             End If
         Next
     End Sub
