@@ -471,7 +471,7 @@ Public Class PanelDesigner
         ' Only the top-level Group is dropped when it empties, which restores the LoadBlank shape
         ' so the next root AddNewItem recreates it. An empty Group inside an item is kept, since
         ' it is that item's own Group.
-        If ((parent.ParentNode Is xmlPanel.DocumentElement) AndAlso (Not (parent.HasChildNodes))) Then
+        If (parent.ParentNode Is xmlPanel.DocumentElement) AndAlso (Not parent.HasChildNodes) Then
             parent.ParentNode.RemoveChild(parent)
         End If
     End Sub
@@ -528,7 +528,7 @@ Public Class PanelDesigner
         Dim moving As Xml.XmlNode = FindNode(itemID)
         ' moving.ParentNode is its Group, and that Group's parent is the owning item. When the
         ' owner is the document element, the item is already top-level.
-        If Not ((moving.ParentNode.ParentNode Is xmlPanel.DocumentElement)) Then
+        If Not (moving.ParentNode.ParentNode Is xmlPanel.DocumentElement) Then
             Dim grandparent As Xml.XmlNode = moving.ParentNode.ParentNode.ParentNode
             Dim target As Xml.XmlNode = moving.ParentNode.ParentNode
             ' Places the item right after the item that owned it, inside the owner's containing
@@ -556,8 +556,8 @@ Public Class PanelDesigner
     Public Function MoveRight(ByVal itemID As String) As Boolean
         Dim moving As Xml.XmlNode = FindNode(itemID)
         ' Needs a previous sibling to move under and a child, its Group, to discard.
-        If (((moving.PreviousSibling Is Nothing) Or _
-            (Not (moving.HasChildNodes)))) Then
+        If (moving.PreviousSibling Is Nothing) Or _
+            (Not moving.HasChildNodes) Then
             Return False
         End If
         ' Refuses items whose Group holds children, so nested items are never lost when the Group
@@ -620,7 +620,7 @@ Public Class PanelDesigner
     '*  This function obtains the ID of a particular xml node
     '******************************************************************
     Public Function GetItemID(ByVal node As Xml.XmlNode) As String
-        Return (GetXMLAttribute("ID", node, "_itemID"))
+        Return GetXMLAttribute("ID", node, "_itemID")
     End Function
 
     '******************************************************************

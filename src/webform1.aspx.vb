@@ -1031,7 +1031,7 @@ Public Class PanelBuilder  '''''''''''''''''''''''''''''   System.Web.UI.Page
     Public Sub Panel_OnTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim controlID, controlText As String
         controlID = CType(sender, TextBox).ID
-        controlText = (CType(sender, TextBox)).Text
+        controlText = CType(sender, TextBox).Text
         Call SetPanelProperty(controlID, controlText)
     End Sub
 
